@@ -9,6 +9,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
 Partial Public Class emr_opconsult_aspx
     Inherits Global.EMR_OPConsult
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
@@ -21,7 +22,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
 
     '''<summary>
     '''menuContainer control.
@@ -30,7 +30,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents menuContainer As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divconfirmation control.
@@ -39,7 +38,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divconfirmation As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''updateProgress1 control.
@@ -48,7 +46,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents updateProgress1 As Global.System.Web.UI.UpdateProgress
 
     '''<summary>
     '''imgPhoto control.
@@ -57,7 +54,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgPhoto As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''btnTeleConsult control.
@@ -66,7 +62,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnTeleConsult As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''btnContagious control.
@@ -75,7 +70,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnContagious As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''btnVulnerble control.
@@ -84,7 +78,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnVulnerble As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''btnEmergency control.
@@ -93,7 +86,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnEmergency As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''imgMLC control.
@@ -102,7 +94,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgMLC As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''imgVIP control.
@@ -111,7 +102,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgVIP As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''imgVVIP control.
@@ -120,7 +110,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgVVIP As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''lblDonor control.
@@ -129,7 +118,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblDonor As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblInvitationStatus control.
@@ -138,7 +126,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblInvitationStatus As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''hdnMeetingId control.
@@ -147,7 +134,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnMeetingId As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnRevS control.
@@ -156,7 +142,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnRevS As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''txtInvData control.
@@ -165,7 +150,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents txtInvData As Global.System.Web.UI.HtmlControls.HtmlTextArea
 
     '''<summary>
     '''hdnPatMobile control.
@@ -174,7 +158,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnPatMobile As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnPatEmail control.
@@ -183,7 +166,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnPatEmail As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''lblPatientId control.
@@ -192,7 +174,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientId As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblPatientName control.
@@ -201,7 +182,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientName As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblPatientAge control.
@@ -210,7 +190,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientAge As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divOccupationHead control.
@@ -219,7 +198,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divOccupationHead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblPatientOccupation control.
@@ -228,7 +206,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientOccupation As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divSpouseOccupationHead control.
@@ -237,7 +214,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divSpouseOccupationHead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblSpouseOccupation control.
@@ -246,7 +222,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblSpouseOccupation As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblPatientContact control.
@@ -255,7 +230,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientContact As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblPatientAddress control.
@@ -264,7 +238,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblPatientAddress As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblDistrict control.
@@ -273,7 +246,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblDistrict As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblNationalityID control.
@@ -282,7 +254,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblNationalityID As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''LblDocName control.
@@ -291,7 +262,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents LblDocName As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblpatientInsurance control.
@@ -300,7 +270,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblpatientInsurance As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblInsurSchemeName control.
@@ -309,7 +278,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblInsurSchemeName As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''imgInsStat control.
@@ -318,7 +286,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgInsStat As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''imgSchStat control.
@@ -327,7 +294,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents imgSchStat As Global.System.Web.UI.HtmlControls.HtmlImage
 
     '''<summary>
     '''lblInsuranceSchemeStat control.
@@ -336,7 +302,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblInsuranceSchemeStat As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divIndROP control.
@@ -345,7 +310,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divIndROP As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divRemarklists control.
@@ -354,7 +318,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divRemarklists As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''txtRemarks control.
@@ -363,7 +326,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents txtRemarks As Global.System.Web.UI.HtmlControls.HtmlTextArea
 
     '''<summary>
     '''rdbremarks control.
@@ -372,7 +334,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents rdbremarks As Global.System.Web.UI.WebControls.RadioButtonList
 
     '''<summary>
     '''btnSaveRemarks control.
@@ -381,7 +342,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnSaveRemarks As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''DivRemarks control.
@@ -390,7 +350,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivRemarks As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''btnRefreshAllergy control.
@@ -399,7 +358,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnRefreshAllergy As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnRefreshPatientInfo control.
@@ -408,7 +366,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnRefreshPatientInfo As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnRefreshClinicalProblem control.
@@ -417,7 +374,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnRefreshClinicalProblem As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnRefershLabResults control.
@@ -426,7 +382,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnRefershLabResults As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnloadreviewdt control.
@@ -435,7 +390,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnloadreviewdt As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnConsultdialogclose control.
@@ -444,7 +398,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnConsultdialogclose As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''hdnMlcFlag control.
@@ -453,7 +406,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnMlcFlag As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnNeedMArkMLC control.
@@ -462,7 +414,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnNeedMArkMLC As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnDocwisePatRemarks control.
@@ -471,7 +422,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnDocwisePatRemarks As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnRemarkStatus control.
@@ -480,7 +430,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnRemarkStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnHiddenConsult control.
@@ -489,7 +438,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnHiddenConsult As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hdnreviewdt control.
@@ -498,7 +446,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnreviewdt As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''hidNewflag control.
@@ -507,7 +454,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hidNewflag As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''chkRevon control.
@@ -516,7 +462,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents chkRevon As Global.System.Web.UI.HtmlControls.HtmlInputCheckBox
 
     '''<summary>
     '''txtReviewDate control.
@@ -525,7 +470,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents txtReviewDate As Global.System.Web.UI.HtmlControls.HtmlInputText
 
     '''<summary>
     '''btnappointment control.
@@ -534,7 +478,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnappointment As Global.System.Web.UI.HtmlControls.HtmlInputImage
 
     '''<summary>
     '''generate control.
@@ -543,7 +486,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents generate As Global.System.Web.UI.WebControls.Button
 
     '''<summary>
     '''BtnPatRecord control.
@@ -552,7 +494,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents BtnPatRecord As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnPrevRemarks control.
@@ -561,7 +502,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnPrevRemarks As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnReConsult control.
@@ -570,7 +510,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnReConsult As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnDonor control.
@@ -579,7 +518,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnDonor As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''btnHideConsult control.
@@ -588,7 +526,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents btnHideConsult As Global.System.Web.UI.HtmlControls.HtmlInputButton
 
     '''<summary>
     '''DivAlergy control.
@@ -597,7 +534,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivAlergy As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''DivReferrence control.
@@ -606,7 +542,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivReferrence As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divClinicalProblem control.
@@ -615,7 +550,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divClinicalProblem As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divCPhead control.
@@ -624,7 +558,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divCPhead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divLastAdmission control.
@@ -633,7 +566,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divLastAdmission As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divLbRslists control.
@@ -642,7 +574,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divLbRslists As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divLbRsltDetails control.
@@ -651,7 +582,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divLbRsltDetails As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''DivLbRsltHead control.
@@ -660,7 +590,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivLbRsltHead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divVHeading control.
@@ -669,7 +598,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divVHeading As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divVtlslists control.
@@ -678,7 +606,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divVtlslists As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''divVtlsDetails control.
@@ -687,7 +614,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents divVtlsDetails As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''DivVtlSgnHead control.
@@ -696,7 +622,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivVtlSgnHead As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''DivExtReference control.
@@ -705,7 +630,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents DivExtReference As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''UpdPanelAllergy control.
@@ -714,7 +638,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents UpdPanelAllergy As Global.System.Web.UI.UpdatePanel
 
     '''<summary>
     '''lblVisitDate control.
@@ -723,7 +646,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblVisitDate As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblTitleDonor control.
@@ -732,7 +654,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblTitleDonor As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblid control.
@@ -741,7 +662,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblid As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblname control.
@@ -750,7 +670,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblname As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''lblAge control.
@@ -759,7 +678,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents lblAge As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''LblDoc control.
@@ -768,7 +686,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents LblDoc As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''iFrameGraphPage1 control.
@@ -777,7 +694,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents iFrameGraphPage1 As Global.System.Web.UI.HtmlControls.HtmlGenericControl
 
     '''<summary>
     '''OpConsult control.
@@ -786,7 +702,6 @@ Partial Public Class emr_opconsult_aspx
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents OpConsult As Global.System.Web.UI.HtmlControls.HtmlForm
 
     <DebuggerNonUserCode()>
     Public Sub New()
