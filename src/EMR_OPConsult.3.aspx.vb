@@ -178,7 +178,7 @@ Partial Class EMR_OPConsult
                                         ' per-vital selection below sorts by ENT_DATE desc again,
                                         ' so row 0 of every selection is the newest entry with
                                         ' that reading.
-                                        CustomDt = drconsultDate.Select("", "ENT_DATE desc").CopyToDataTable
+                                        CustomDt = drconsultDate.Select("", "ENT_DATE desc").CopyToDataTable.DefaultView.ToTable(False, VitalsnameArr)
                                         If CustomDt.Rows.Count > 0 Then
                                             ' The heading is set only on this path. On the "No
                                             ' vital signs found." paths it keeps whatever value it

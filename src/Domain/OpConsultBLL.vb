@@ -96,7 +96,7 @@ Namespace Cylaza.Mediware.CAS.Domain
 
         ''' <summary>The dates of the patient's visits.</summary>
         Public Function GetOpVisits(ByVal ptNo As String, ByVal doCode As String, ByVal visitCount As Integer, ByVal hidden As String) As DataTable
-            Return GetTable("SELECT visitdate FROM visit WHERE pt_no = @p0 ORDER BY visitdate DESC", ptNo)
+            Return GetTable("SELECT visitdate::date AS visitdate FROM visit WHERE pt_no = @p0 ORDER BY visitdate DESC", ptNo)
         End Function
 
     End Class
