@@ -63,6 +63,10 @@ Public Class GenFunction
                 mail.Body = htmlBody
                 mail.IsBodyHtml = True
                 Using client As New SmtpClient()
+                    ' Mono's SmtpClient takes only the network settings from mailSettings: the delivery method and pickup directory are set here.
+                    Dim smtp As Net.Configuration.SmtpSection = ConfigurationManager.GetSection("system.net/mailSettings/smtp")
+                    client.DeliveryMethod = smtp.DeliveryMethod
+                    client.PickupDirectoryLocation = smtp.SpecifiedPickupDirectory.PickupDirectoryLocation
                     client.Send(mail)
                 End Using
             End Using

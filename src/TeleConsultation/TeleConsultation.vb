@@ -22,7 +22,10 @@ Namespace Cylaza.Mediware.TeleConsultation
         Public Function GetMeetingInfo(ByVal info As TeleConsultInfo, ByVal meeting As TeleConsultMeeting) As TeleConsultMeeting
             If Not CanMeet(info, meeting) Then Return meeting
             Dim gen As New GenFunction
-            Dim id As String = gen.GetBase64Url(meeting.MeetingId)
+            ' A meeting made by GenerateInvitation goes by its token, but is held at the meeting id in the token ("mid").
+            Dim parts As String() = meeting.MeetingId.Split("."c)
+            Dim id As String = gen.GetBase64Url(If(parts.Length <> 3, meeting.MeetingId, Text.RegularExpressions.Regex.Match(Text.Encoding.UTF8.GetString(
+                Convert.FromBase64String(parts(1).Replace("-"c, "+"c).Replace("_"c, "/"c).PadRight(((parts(1).Length + 3) \ 4) * 4, "="c))), """mid"":""([^""]*)""").Groups(1).Value))
             Dim patient As String = String.Format("""ptn"":""{0}"",""ptName"":""{1}""", meeting.PatientID, (meeting.PatientName & "").Replace("""", ""))
             meeting.MeetingStartUrl = info.TeleConsultAppUrl & "&id=" & id & "&jwt=" &
                 gen.CreateJWT(String.Format("{{""mid"":""{0}"",""type"":""H"",""doc"":""{1}"",{2}}}", id, (meeting.DoctorName & "").Replace("""", ""), patient), info.OwnerSecret)
