@@ -62,6 +62,7 @@ NGINX
 stop() {
   [ -f "$RUN/nginx.pid" ] && nginx -c "$RUN/nginx.conf" -s stop 2>/dev/null || true
   pkill -f "fastcgi-mono-server4.exe .*:$FCGI_PORT" 2>/dev/null || true
+  while pgrep -f "fastcgi-mono-server4.exe .*:$FCGI_PORT" >/dev/null; do sleep 0.5; done
   rm -f "$RUN/nginx.pid"
 }
 

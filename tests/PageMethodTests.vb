@@ -79,9 +79,7 @@ Public Class PageMethodTests
         Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "N", ",""invType"":""E"",""invTo"":""a" & site.Key & "@example.org""")).GetString)
         Assert.Equal("Y", CStr(Site.Value("SELECT invitationsend FROM appointment WHERE bk_slno = @p0", "B" & site.Key)))
         Dim token As String = CStr(Site.Value("SELECT adc_teleconsultid FROM appointment WHERE bk_slno = @p0", "B" & site.Key))
-        Dim meeting As JsonElement = Claims(token)
-        Assert.Equal("M" & site.Key, meeting.GetProperty("mid").GetString)
-        Assert.Equal("2026-12-20T10:30", meeting.GetProperty("start").GetString)
+        Assert.Equal("M" & site.Key, token)
 
         Dim first As String = Mail("a" & site.Key & "@example.org")
         Assert.Contains("Subject: Tele Consultation with Dr. John Smith", first)

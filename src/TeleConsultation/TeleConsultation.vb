@@ -7,14 +7,10 @@ Namespace Cylaza.Mediware.TeleConsultation
     Public Class TeleConsultation
 
         ''' <summary>
-        ''' Creates the meeting: its id becomes a token, signed with the owner's secret, of the meeting
-        ''' id, subject, start, duration and password; then fills in its URLs as GetMeetingInfo does.
+        ''' Creates the meeting of an invitation. A meeting is held at its meeting id, so that id is also
+        ''' the token the caller keeps for later invitations; its URLs are filled in as GetMeetingInfo does.
         ''' </summary>
         Public Function GenerateInvitation(ByVal info As TeleConsultInfo, ByVal meeting As TeleConsultMeeting) As TeleConsultMeeting
-            If Not CanMeet(info, meeting) Then Return meeting
-            meeting.MeetingId = New GenFunction().CreateJWT(String.Format("{{""mid"":""{0}"",""sub"":""{1}"",""start"":""{2:yyyy-MM-ddTHH:mm}"",""dur"":{3},""pwd"":""{4}""}}",
-                                                                          meeting.MeetingId, meeting.MeetingSubject.Replace("""", ""), meeting.StartTime,
-                                                                          meeting.Duration, meeting.Password), info.OwnerSecret)
             Return GetMeetingInfo(info, meeting)
         End Function
 
@@ -22,10 +18,7 @@ Namespace Cylaza.Mediware.TeleConsultation
         Public Function GetMeetingInfo(ByVal info As TeleConsultInfo, ByVal meeting As TeleConsultMeeting) As TeleConsultMeeting
             If Not CanMeet(info, meeting) Then Return meeting
             Dim gen As New GenFunction
-            ' A meeting made by GenerateInvitation goes by its token, but is held at the meeting id in the token ("mid").
-            Dim parts As String() = meeting.MeetingId.Split("."c)
-            Dim id As String = gen.GetBase64Url(If(parts.Length <> 3, meeting.MeetingId, Text.RegularExpressions.Regex.Match(Text.Encoding.UTF8.GetString(
-                Convert.FromBase64String(parts(1).Replace("-"c, "+"c).Replace("_"c, "/"c).PadRight(((parts(1).Length + 3) \ 4) * 4, "="c))), """mid"":""([^""]*)""").Groups(1).Value))
+            Dim id As String = gen.GetBase64Url(meeting.MeetingId)
             Dim patient As String = String.Format("""ptn"":""{0}"",""ptName"":""{1}""", meeting.PatientID, (meeting.PatientName & "").Replace("""", ""))
             meeting.MeetingStartUrl = info.TeleConsultAppUrl & "&id=" & id & "&jwt=" &
                 gen.CreateJWT(String.Format("{{""mid"":""{0}"",""type"":""H"",""doc"":""{1}"",{2}}}", id, (meeting.DoctorName & "").Replace("""", ""), patient), info.OwnerSecret)
