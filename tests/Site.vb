@@ -32,23 +32,24 @@ Public Class Site
     End Sub
 
     Public Shared Function Exec(ByVal sql As String, ByVal ParamArray values As Object()) As Integer
-        Using con As New NpgsqlConnection(ConnectionString), cmd As New NpgsqlCommand(sql, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("p" & i, If(values(i), DBNull.Value))
-            Next
+        Using cmd As NpgsqlCommand = Command(sql, values), con As NpgsqlConnection = cmd.Connection
             Return cmd.ExecuteNonQuery()
         End Using
     End Function
 
     Public Shared Function Value(ByVal sql As String, ByVal ParamArray values As Object()) As Object
-        Using con As New NpgsqlConnection(ConnectionString), cmd As New NpgsqlCommand(sql, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("p" & i, If(values(i), DBNull.Value))
-            Next
+        Using cmd As NpgsqlCommand = Command(sql, values), con As NpgsqlConnection = cmd.Connection
             Return cmd.ExecuteScalar()
         End Using
+    End Function
+
+    Private Shared Function Command(ByVal sql As String, ByVal values As Object()) As NpgsqlCommand
+        Dim cmd As New NpgsqlCommand(sql, New NpgsqlConnection(ConnectionString))
+        cmd.Connection.Open()
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("p" & i, If(values(i), DBNull.Value))
+        Next
+        Return cmd
     End Function
 
     ''' <summary>Gives the user a menu row of the module WE; returns its id.</summary>
