@@ -92,3 +92,4 @@ CREATE TABLE IF NOT EXISTS service_param (
 CREATE TABLE IF NOT EXISTS sms_outbox (
     sms_id serial PRIMARY KEY, mobileno text NOT NULL, message text NOT NULL, messagetype text, mh_code text,
     module_code text, created timestamp NOT NULL DEFAULT now());
+INSERT INTO vital_panic_limits SELECT WHERE NOT EXISTS (SELECT 1 FROM vital_panic_limits);
