@@ -7,7 +7,7 @@ ROOT=$(cd "$(dirname "$0")" && pwd)
 RUN=$ROOT/.run
 PORT=${PORT:-8080}
 FCGI_PORT=${FCGI_PORT:-9070}
-export MONO_IOMAP=all PGPASSWORD=opconsult
+export MONO_IOMAP=all PGPASSWORD=opconsult PGOPTIONS=--client-min-messages=warning
 
 install() {
   local pkgs="mono-fastcgi-server4 nginx-light postgresql libjs-jquery libmono-system-web-extensions4.0-cil libmono-system-web-services4.0-cil libmono-system-data-datasetextensions4.0-cil"

@@ -174,7 +174,7 @@ Partial Class EMR_OPConsult
                                     End If
                                     If drconsultDate.Select("", "ENT_DATE desc").Length > 0 Then
                                         Dim drtemp1 As New DataTable
-                                        ' CustomDt is a new table sorted newest first. Each
+                                        ' CustomDt is a new table of the marked vitals' columns (VitalsnameArr), sorted newest first. Each
                                         ' per-vital selection below sorts by ENT_DATE desc again,
                                         ' so row 0 of every selection is the newest entry with
                                         ' that reading.
