@@ -5,14 +5,13 @@ Namespace Cylaza.Mediware.CAS.Domain
     Public Class DoctorBLL
 
         Private Shared ReadOnly Columns As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {{"DoCode", "do_code"}}
-        Private Shared ReadOnly Operators As String() = {"=", "<>", "<", ">", "<=", ">="}
 
         ''' <summary>The doctors that meet every condition of the criteria.</summary>
         Public Function Retrieve(ByVal crit As Criteria) As List(Of DoctorDto)
             Dim sql As String = "SELECT sac_alias, doc_name, doc_qualification FROM doctor WHERE true"
             Dim values As New List(Of Object)
             For Each item As String() In crit.Items
-                If Not Columns.ContainsKey(item(0)) OrElse Array.IndexOf(Operators, item(1)) < 0 Then
+                If Not Columns.ContainsKey(item(0)) OrElse item(1) <> "=" Then
                     Throw New ArgumentException("Unknown condition: " & item(0) & " " & item(1))
                 End If
                 sql &= " AND " & Columns(item(0)) & " " & item(1) & " @p" & values.Count
