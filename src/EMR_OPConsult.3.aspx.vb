@@ -63,7 +63,7 @@ Partial Class EMR_OPConsult
                         ElseIf row("DVC_VITALNAME") = "OPN_RESPIRATION" Then
                             row("Status") = "RESPIRATION,RESP_PANIC_MIN,RESP_PANIC_MAX"
                         ElseIf row("DVC_VITALNAME") = "OPN_SBP" Then
-                            row("Status") = "SBP,SBP_PANIC_MIN,SBP_PANIC_MAX"
+                            row("Status") = "SBP,SBP_PANIC_MIN,SBP_PANIC_MAX,DBP,DBP_PANIC_MIN,DBP_PANIC_MAX"
                         ElseIf row("DVC_VITALNAME") = "OPN_DBP" Then
                             row("Status") = "DBP,DBP_PANIC_MIN,DBP_PANIC_MAX"
                         ElseIf row("DVC_VITALNAME") = "OPN_WEIGHT" Then
@@ -174,11 +174,11 @@ Partial Class EMR_OPConsult
                                     End If
                                     If drconsultDate.Select("", "ENT_DATE desc").Length > 0 Then
                                         Dim drtemp1 As New DataTable
-                                        ' CustomDt is a new table of the marked vitals' columns (VitalsnameArr), sorted newest first. Each
+                                        ' CustomDt is a new table of the marked vitals' columns (VitalsnameArr, each once), sorted newest first. Each
                                         ' per-vital selection below sorts by ENT_DATE desc again,
                                         ' so row 0 of every selection is the newest entry with
                                         ' that reading.
-                                        CustomDt = drconsultDate.Select("", "ENT_DATE desc").CopyToDataTable.DefaultView.ToTable(False, VitalsnameArr)
+                                        CustomDt = drconsultDate.Select("", "ENT_DATE desc").CopyToDataTable.DefaultView.ToTable(False, VitalsnameArr.Distinct().ToArray())
                                         If CustomDt.Rows.Count > 0 Then
                                             ' The heading is set only on this path. On the "No
                                             ' vital signs found." paths it keeps whatever value it

@@ -178,27 +178,36 @@ Public Class PageLoadTests
     End Sub
 
     Private Shared Sub SetPanicLimits(ByVal ParamArray limits As Object())
-        Site.Exec("DELETE FROM vital_panic_limits; INSERT INTO vital_panic_limits (temp_panic_min, temp_panic_max, pulse_panic_min, pulse_panic_max, resp_panic_min, resp_panic_max, spo2_panic_min, spo2_panic_max) " &
-                  "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7)", limits)
+        Site.Exec("DELETE FROM vital_panic_limits; INSERT INTO vital_panic_limits (temp_panic_min, temp_panic_max, pulse_panic_min, pulse_panic_max, resp_panic_min, resp_panic_max, spo2_panic_min, spo2_panic_max, " &
+                  "sbp_panic_min, sbp_panic_max, dbp_panic_min, dbp_panic_max) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11)", limits)
     End Sub
 
     <Fact>
     Public Sub VitalsShowMarkedVitalsLatestReadingsRedOutsidePanicAndTheUnit()
         Dim site As New Site
-        SetPanicLimits(35, 39, 60, 150, 0, 20, 95, 100)
+        SetPanicLimits(35, 39, 60, 150, 0, 20, 95, 100, 90, 140, 60, 90)
         Site.Exec("UPDATE hospital_settings SET defaultunitoftemp = 'F'")
         Site.Exec("INSERT INTO doctor_settings (do_code, showvitalsinrightpanel) VALUES (@p0, 'Y')", site.DoCode)
-        Site.Exec("INSERT INTO doctor_vital VALUES (@p0, 'OPN_TEMPRATURE'), (@p0, 'OPN_PULSE'), (@p0, 'OPN_RESPIRATION')", site.DoCode)
-        Dim today As Date = Date.Today.AddHours(9), yesterday As Date = Date.Today.AddDays(-1).AddHours(14).AddMinutes(5)
+        Site.Exec("INSERT INTO doctor_vital VALUES (@p0, 'OPN_TEMPRATURE'), (@p0, 'OPN_PULSE'), (@p0, 'OPN_RESPIRATION'), (@p0, 'OPN_SBP')", site.DoCode)
+        Dim today As Date = Date.Today.AddHours(9), yesterday As Date = Date.Today.AddDays(-1).AddHours(14).AddMinutes(5), early As Date = Date.Today.AddHours(8).AddMinutes(5)
         Site.Exec("INSERT INTO vital_sign (pt_no, ent_date, temperature, pulse, respiration, spo2) VALUES (@p0, @p1, 39.5, 0, 30, 80), (@p0, @p2, 37, 150, 12, 0)", site.PtNo, today, yesterday)
+        Site.Exec("INSERT INTO vital_sign (pt_no, ent_date, sbp, dbp, weight) VALUES (@p0, @p1, 120, 95, 70)", site.PtNo, early)
         site.Open()
 
         Dim vitals As String = site.Element("divVtlslists")
         Assert.Contains("<td colspan='2'> " & Stamp(today) & "</td></tr><tr><td>Temperature</td><td style='color:red;'> <b> 39.5<sup> O</sup> F</b></td></tr>", vitals)
         Assert.Contains("<td colspan='2'> " & Stamp(yesterday) & "</td></tr><tr><td>Pulse</td><td>  <b> 150 /min </b></td></tr>", vitals)
         Assert.Contains("<td colspan='2'> " & Stamp(today) & "</td></tr><tr><td>Respiration</td><td>  <b> 30 /min </b></td></tr>", vitals)
+        Dim pressure As String = "<td colspan='2'> " & Stamp(early) & "</td></tr><tr><td>Blood Pressure</td><td style='color:red'>  <b> 120 / 95 mm Hg </b></td></tr>"
+        Assert.Contains(pressure, vitals)
         Assert.DoesNotContain("SpO", vitals)
+        Assert.DoesNotContain("Weight", vitals)
         Assert.Equal("Vital Signs", site.Text("divVHeading"))
+
+        ' Blood pressure marked under both of its codes still shows.
+        Site.Exec("INSERT INTO doctor_vital VALUES (@p0, 'OPN_DBP')", site.DoCode)
+        site.Open()
+        Assert.Contains(pressure, site.Element("divVtlslists"))
     End Sub
 
     <Fact>
