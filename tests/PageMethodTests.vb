@@ -99,21 +99,24 @@ Public Class PageMethodTests
     <Fact>
     Public Sub SmsInvitationIsQueuedFromTheTemplateOrTheDefault()
         Dim site As Site = TeleSite(False)
-        Site.Exec("INSERT INTO service_param VALUES ('MSS', 'TELECONSULT INVITATION SMS', '<PATIENT> (<PATIENTID>), <DOCTOR> <DATE> <TIME> <MEETINGID> <TELECONSULTLINK>', 'TELE') " &
-                  "ON CONFLICT (module, param_name) DO UPDATE SET smstemplate = excluded.smstemplate, moc_desc = excluded.moc_desc")
-        Dim sms As String = "SELECT message FROM sms_outbox WHERE mobileno = @p0 AND messagetype = 'TELE' AND mh_code = @p1 AND module_code = 'WE'"
+        Dim sms As String = "SELECT message FROM sms_outbox WHERE mobileno = @p0 AND messagetype = 'TELECONSULT' AND mh_code = @p1 AND module_code = 'WE'"
         Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "Y", ",""invType"":""S"",""invTo"":""1" & site.Key & """")).GetString)
         Assert.Equal("Y", CStr(Site.Value("SELECT invitationsend FROM visit WHERE visit_no = @p0", site.VisitNo)))
         Dim token As String = CStr(Site.Value("SELECT adc_teleconsultid FROM visit WHERE visit_no = @p0", site.VisitNo))
         Dim at As Date = CDate(Site.Value("SELECT adc_teleconsulttime FROM visit WHERE visit_no = @p0", site.VisitNo))
-        Dim sent As String = at.ToString("dd/MM/yyyy hh:mm tt", Globalization.CultureInfo.InvariantCulture)
-        Dim message As String = CStr(Site.Value(sms, "1" & site.Key, site.HoCode))
-        Assert.StartsWith("jane doe (" & site.PtNo & "), Dr. John Smith " & sent & " " & token & " " & MeetingUrl & "&id=" & B64(site.VisitNo) & "&jwt=", message)
-
-        Site.Exec("UPDATE service_param SET smstemplate = NULL WHERE module = 'MSS' AND param_name = 'TELECONSULT INVITATION SMS'")
-        Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "Y", ",""invType"":""S"",""invTo"":""2" & site.Key & """")).GetString)
         Assert.StartsWith("Hi jane doe, Your tele-consultation with Dr. John Smith is scheduled on " & at.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture) &
                           " Time:" & at.ToString("hh:mm tt", Globalization.CultureInfo.InvariantCulture) & ". Please follow the link on time " & MeetingUrl & "&id=" & B64(site.VisitNo),
+                          CStr(Site.Value(sms, "1" & site.Key, site.HoCode)))
+
+        Const Row As String = " WHERE module = 'MSS' AND param_name = 'TELECONSULT INVITATION SMS'"
+        Try
+            Site.Exec("UPDATE service_param SET smstemplate = '<PATIENT> (<PATIENTID>), <DOCTOR> <DATE> <TIME> <MEETINGID> <TELECONSULTLINK>'" & Row)
+            Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "Y", ",""invType"":""S"",""invTo"":""2" & site.Key & """")).GetString)
+        Finally
+            Site.Exec("UPDATE service_param SET smstemplate = NULL" & Row)
+        End Try
+        Dim sent As String = at.ToString("dd/MM/yyyy hh:mm tt", Globalization.CultureInfo.InvariantCulture)
+        Assert.StartsWith("jane doe (" & site.PtNo & "), Dr. John Smith " & sent & " " & token & " " & MeetingUrl & "&id=" & B64(site.VisitNo) & "&jwt=",
                           CStr(Site.Value(sms, "2" & site.Key, site.HoCode)))
         Assert.Equal(token, CStr(Site.Value("SELECT adc_teleconsultid FROM visit WHERE visit_no = @p0", site.VisitNo)))
     End Sub

@@ -93,3 +93,5 @@ CREATE TABLE IF NOT EXISTS sms_outbox (
     sms_id serial PRIMARY KEY, mobileno text NOT NULL, message text NOT NULL, messagetype text, mh_code text,
     module_code text, created timestamp NOT NULL DEFAULT now());
 INSERT INTO vital_panic_limits SELECT WHERE NOT EXISTS (SELECT 1 FROM vital_panic_limits);
+-- The tele-consult invitation SMS: no template, so the page's own default message is sent.
+INSERT INTO service_param (module, param_name, moc_desc) VALUES ('MSS', 'TELECONSULT INVITATION SMS', 'TELECONSULT') ON CONFLICT DO NOTHING;
