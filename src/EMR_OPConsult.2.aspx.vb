@@ -368,11 +368,11 @@ Partial Class EMR_OPConsult
 
                     opvisitdt = objCpoe.GetOpVisits(Request("pt_no"), Request("DoCode"), 0, "N")
                     If opvisitdt.Rows.Count > 0 Then
-                        If opvisitdt.Select("VISITDATE <= #" & VisitDate.ToString & "#").Length > 0 Then
+                        If opvisitdt.Select("VISITDATE <= #" & VisitDate.ToString(CultureInfo.InvariantCulture) & "#").Length > 0 Then
 
 
                             Dim dtvd As New System.Data.DataTable
-                            dtvd = opvisitdt.Select("VISITDATE <= #" & VisitDate.ToString & "#", "VISITDATE DESC").CopyToDataTable
+                            dtvd = opvisitdt.Select("VISITDATE <= #" & VisitDate.ToString(CultureInfo.InvariantCulture) & "#", "VISITDATE DESC").CopyToDataTable
                             If dtvd.Rows.Count > 0 Then
                                 dtto = CDate(dtvd.Rows(0)("VISITDATE"))
                                 If dtvd.Rows.Count > 1 Then
@@ -478,6 +478,7 @@ Partial Class EMR_OPConsult
                 divLbRslists.InnerHtml = SbLb.ToString()
 
             End If
+            Return True
         Catch ex As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")

@@ -279,10 +279,10 @@ Partial Class EMR_OPConsult
                                                     ' The colour check runs when either SBP or DBP has a
                                                     ' reading and both of its own limits are set. The
                                                     ' test below compares each value with its own
-                                                    ' limits, so either one out of range turns the whole
-                                                    ' pair red.
+                                                    ' limits where both are set, so either one out of
+                                                    ' range turns the whole pair red.
                                                     If (Not IsDBNull(drtemp1.Rows(0)("SBP")) AndAlso Val(drtemp1.Rows(0)("SBP")) > 0 AndAlso Val(drtemp1.Rows(0)("SBP_PANIC_MIN")) > 0 AndAlso Val(drtemp1.Rows(0)("SBP_PANIC_MAX")) > 0) Or (Not IsDBNull(drtemp1.Rows(0)("DBP")) AndAlso Val(drtemp1.Rows(0)("DBP")) > 0 AndAlso Val(drtemp1.Rows(0)("DBP_PANIC_MIN")) > 0 AndAlso Val(drtemp1.Rows(0)("DBP_PANIC_MAX")) > 0) Then
-                                                        If Val(drtemp1.Rows(0)("SBP")) < Val(drtemp1.Rows(0)("SBP_PANIC_MIN")) Or Val(drtemp1.Rows(0)("SBP")) > Val(drtemp1.Rows(0)("SBP_PANIC_MAX")) Or Val(drtemp1.Rows(0)("DBP")) < Val(drtemp1.Rows(0)("DBP_PANIC_MIN")) Or Val(drtemp1.Rows(0)("DBP")) > Val(drtemp1.Rows(0)("DBP_PANIC_MAX")) Then
+                                                        If (Val(drtemp1.Rows(0)("SBP_PANIC_MIN")) > 0 AndAlso Val(drtemp1.Rows(0)("SBP_PANIC_MAX")) > 0 AndAlso (Val(drtemp1.Rows(0)("SBP")) < Val(drtemp1.Rows(0)("SBP_PANIC_MIN")) Or Val(drtemp1.Rows(0)("SBP")) > Val(drtemp1.Rows(0)("SBP_PANIC_MAX")))) Or (Val(drtemp1.Rows(0)("DBP_PANIC_MIN")) > 0 AndAlso Val(drtemp1.Rows(0)("DBP_PANIC_MAX")) > 0 AndAlso (Val(drtemp1.Rows(0)("DBP")) < Val(drtemp1.Rows(0)("DBP_PANIC_MIN")) Or Val(drtemp1.Rows(0)("DBP")) > Val(drtemp1.Rows(0)("DBP_PANIC_MAX")))) Then
 
                                                             sb.Append(If(Val(drtemp1.Rows(0)("SBP")) <> 0, "<tr><td colspan='2'> " & objClsFun.GetDateString(drtemp1.Rows(0)("ENT_DATE"), "dd/MM/yyyy hh:mm:ss tt") & "</td></tr><tr><td>Blood Pressure</td><td style='color:red'>  <b> " & drtemp1.Rows(0)("SBP") & " / " & drtemp1.Rows(0)("DBP") & " mm Hg </b></td></tr>", ""))
                                                         Else
@@ -589,7 +589,7 @@ Partial Class EMR_OPConsult
             objGenFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Return False
         End Try
-        Return Nothing
+        Return True
     End Function
 
 End Class

@@ -42,10 +42,10 @@ Partial Class EMR_OPConsult
 
         Try
 
-            ' IsFemale becomes True only when ptc_sex is exactly "F". A missing table or a null
-            ' sex leaves it False, which hides the antenatal page.
+            ' IsFemale becomes True only when ptc_sex is exactly "F". A missing table or row, or a
+            ' null sex leaves it False, which hides the antenatal page.
             Dim dtPatient As DataTable = objBLL.GetPatientById(Request("pt_no").ToString.Trim, "", "", "", "")
-            If Not dtPatient Is Nothing Then
+            If Not dtPatient Is Nothing AndAlso dtPatient.Rows.Count > 0 Then
                 If Not IsDBNull(dtPatient.Rows(0).Item("ptc_sex")) Then
                     If dtPatient.Rows(0).Item("ptc_sex") = "F" Then IsFemale = True
                 End If
@@ -125,7 +125,7 @@ Partial Class EMR_OPConsult
                     nonmenuItem1 = nonmenuItem1 & "&Cmodule=WE"
                     nonmenuItem1 = nonmenuItem1 & "&cvslno=" & Request("CvSlNo")
                     nonmenuItem1 = nonmenuItem1 & "&MenuId=" & dr.Item("MenuId")
-                    nonmenuItem1 = nonmenuItem1 & "&MenuName=" & dr.Item("MenuName")
+                    nonmenuItem1 = nonmenuItem1 & "&MenuName=" & Server.UrlEncode(dr.Item("MenuName") & "")
 
                     ' The URL is HTML-encoded for the data-url attribute. The ExtUrl class marks
                     ' the same links whose placeholders were filled above.

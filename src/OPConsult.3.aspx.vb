@@ -149,7 +149,7 @@ Partial Class EMR_OPConsult
                         Dim jwttokenstr As String = ""
                         Dim doctorname = objDoctordto.Salutation.Replace(".", "") + ". " + objDoctordto.DocName
                         jwttokenstr = "{'mid':'" + objGen.GetBase64Url(meetingId) + "','doc':'" + doctorname.Replace("'", "") + "','type':'G','ptn':'" + ptNo + "','ptName':'" + ptName.Replace("'", "''") + "'}"
-                        webTeleConsultUrl = webTeleConsultUrl + "&jwt=" + objGen.CreateJWT(jwttokenstr, "YOUR_JWT_SECRET")
+                        webTeleConsultUrl = webTeleConsultUrl + "&jwt=" + objGen.CreateJWT(jwttokenstr, objBllconsult.GetTeleConsultSettings(DoCode, Session("HoCode"))(0)("DOC_TELECONSULTAPPSECRET") & "")
                         If dtTeleConsultInfo(0)("InvitationSend") = "N" Then
                             lblInvitationStatus.InnerText = "Tele Consult Invitation not yet send to patient."
                         End If

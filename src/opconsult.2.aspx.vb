@@ -296,7 +296,7 @@ Partial Public Class EMR_OPConsult
             End If
 
         Catch ex As Exception
-            Response.Write(" GetReferenceDetails " + ex.Message)
+            GnclFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
@@ -328,7 +328,7 @@ Partial Public Class EMR_OPConsult
                     htmltbl.Append("<tr>")
                     htmltbl.Append("<td style='padding-right:8px;vertical-align:top;border-bottom:1px solid rgb(230, 230, 230);color:gray'>" & intCount & ".")
                     htmltbl.Append("</td><td style='vertical-align:top;border-bottom:1px solid rgb(230, 230, 230);white-space: pre-wrap;word-break: break-word;'>")
-                    htmltbl.Append(StrConv(Row.Item("GenericName") & IIf(IsDBNull(Row.Item("MedicineItem")), "", " (" & Row.Item("MedicineItem") & ") "), vbProperCase))
+                    htmltbl.Append(HttpUtility.HtmlEncode(StrConv(Row.Item("GenericName") & IIf(IsDBNull(Row.Item("MedicineItem")), "", " (" & Row.Item("MedicineItem") & ") "), vbProperCase)))
                     htmltbl.Append("</td></tr>")
                 Next
                 For Each OtherRow In dtOtherAllrgy.Select
@@ -339,7 +339,7 @@ Partial Public Class EMR_OPConsult
                     htmltbl.Append("<tr>")
                     htmltbl.Append("<td style='padding-right:8px;vertical-align:top;border-bottom:1px solid rgb(230, 230, 230);color:gray'>" & intCount & ".")
                     htmltbl.Append("</td><td style='vertical-align:top;border-bottom:1px solid rgb(230, 230, 230);white-space: pre-wrap;word-break: break-word;'>")
-                    htmltbl.Append(StrConv(OtherRow.Item("ALGYTYPE") & " (" & OtherRow.Item("OTHERALLERGY") & ") ", vbProperCase))
+                    htmltbl.Append(HttpUtility.HtmlEncode(StrConv(OtherRow.Item("ALGYTYPE") & " (" & OtherRow.Item("OTHERALLERGY") & ") ", vbProperCase)))
                     htmltbl.Append("</td></tr>")
                 Next
                 If dtHeredity IsNot Nothing Then
@@ -350,7 +350,7 @@ Partial Public Class EMR_OPConsult
                         If dtHeredity.Rows(0).Item("OTHERALLERGY").ToString.ToUpper = "NKA" Then
                             htmltbl.Append("No Known Allergies")
                         Else
-                            htmltbl.Append(dtHeredity.Rows(0).Item("OTHERALLERGY"))
+                            htmltbl.Append(HttpUtility.HtmlEncode(dtHeredity.Rows(0).Item("OTHERALLERGY").ToString))
                         End If
                         htmltbl.Append("</td></tr>")
                     End If
@@ -364,6 +364,7 @@ Partial Public Class EMR_OPConsult
                     DivAlergy.Visible = False
                 End If
             End If
+            LoadAllergies = True
         Catch ex As Exception
             gnclsFunctions = New GenFunction
             gnclsFunctions.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")

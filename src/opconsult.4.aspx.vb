@@ -133,6 +133,7 @@ Partial Class EMR_OPConsult
 
                         If Not IsNothing(dt) AndAlso dt.Rows.Count > 0 Then
                             sms.Message = dt(0)("SMSTemplate") & ""
+                            sms.MessageType = dt(0)("MOC_DESC") & ""
                         End If
 
                         If String.IsNullOrEmpty(sms.Message) Then
@@ -147,7 +148,6 @@ Partial Class EMR_OPConsult
                         sms.Message = sms.Message.Replace("<TIME>", Func.GetDateString(VisitDate, "hh:mm tt"))
                         sms.Message = sms.Message.Replace("<TELECONSULTLINK>", tele.MeetingJoinUrl)
                         sms.MobileNo = paramData("invTo")
-                        sms.MessageType = dt(0)("MOC_DESC") & ""
                         sms.MultiHospitalCode = HttpContext.Current.Session("HoCode")
                         sms.ModuleCode = "WE"
 
@@ -234,7 +234,7 @@ Partial Class EMR_OPConsult
             Else
                 hdnHiddenConsult.Value = "N"
             End If
-
+            Return True
         Catch ex As Exception
             Dim objFunc As New GenFunction
             objFunc.AddToLogFile("Method : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")

@@ -96,7 +96,7 @@ Public Class PageLoadTests
     Public Sub SidePanelsShowAllergiesReferencesClinicalProblemAndLastAdmission()
         Dim site As New Site, cv As String = "C" & site.Key
         Site.Exec("INSERT INTO allergy (pt_no, kind, genericname, medicineitem, algytype, otherallergy) VALUES " &
-                  "(@p0, 'D', 'paracetamol', 'crocin', NULL, NULL), (@p0, 'D', 'aspirin', NULL, NULL, NULL), (@p0, 'X', NULL, NULL, 'food', 'peanuts'), (@p0, '', NULL, NULL, NULL, 'nka')", site.PtNo)
+                  "(@p0, 'D', 'paracetamol', 'crocin', NULL, NULL), (@p0, 'D', 'aspirin', NULL, NULL, NULL), (@p0, 'X', NULL, NULL, 'food', '<b>peanuts</b>'), (@p0, '', NULL, NULL, NULL, 'nka')", site.PtNo)
         Site.Exec("INSERT INTO reference VALUES ('OP', NULL, @p0, @p1, 'Ann Lee', 'Cardiology', '2026-12-10 09:30', '2026-12-11 14:05:06'), " &
                   "('CVOP', @p2, @p0, NULL, 'Bob Ray', 'general surgery', '2026-12-09 08:00', '2026-12-09 10:00:00')", site.PtNo, site.VisitNo, cv)
         Site.Exec("UPDATE visit SET rhc_desc = 'City Hospital', ref_doc_name = 'Carl Diaz' WHERE visit_no = @p0", site.VisitNo)
@@ -104,7 +104,7 @@ Public Class PageLoadTests
         Site.Exec("INSERT INTO ip_admission VALUES (@p0, @p1, '2026-11-01 08:00', NULL), (@p0, @p1, '2025-03-01 08:00', '2025-03-05 10:00')", site.PtNo, site.DoCode)
         site.Open("&CvSlNo=" & cv)
 
-        Assert.Equal("Allergies ( 3 Nos. ) 1. Paracetamol (Crocin) 2. Aspirin 3. Food (Peanuts) No Known Allergies", site.Text("DivAlergy"))
+        Assert.Equal("Allergies ( 3 Nos. ) 1. Paracetamol (Crocin) 2. Aspirin 3. Food (<B>Peanuts</B>) No Known Allergies", site.Text("DivAlergy"))
         Assert.Equal("Reference Ref. from Dr. Ann Lee , Cardiology Ref. on : 10/12/2026 09:30 AM Req. Date : 11/12/2026 02:05:06 PM", site.Text("divIndROP"))
         Assert.Equal("Reference from IP Reference from IP, by Dr. Bob Ray [General Surgery] Reference On : 09/12/2026 Requested Date : 09/12/2026 10:00:00 AM", site.Text("DivReferrence"))
         Assert.Contains("data-cvslno='" & cv & "'", site.Element("DivReferrence"))
@@ -123,9 +123,9 @@ Public Class PageLoadTests
             Assert.True(site.Element(id) Is Nothing, id)
         Next
 
-        Site.Exec("INSERT INTO allergy (pt_no, kind, otherallergy) VALUES (@p0, '', 'Latex gloves')", site.PtNo)
+        Site.Exec("INSERT INTO allergy (pt_no, kind, otherallergy) VALUES (@p0, '', 'Latex <b>gloves</b>')", site.PtNo)
         site.Open()
-        Assert.Equal("Allergies ( 0 Nos. ) Latex gloves", site.Text("DivAlergy"))
+        Assert.Equal("Allergies ( 0 Nos. ) Latex <b>gloves</b>", site.Text("DivAlergy"))
     End Sub
 
     <Fact>
@@ -208,6 +208,11 @@ Public Class PageLoadTests
         Site.Exec("INSERT INTO doctor_vital VALUES (@p0, 'OPN_DBP')", site.DoCode)
         site.Open()
         Assert.Contains(pressure, site.Element("divVtlslists"))
+
+        ' Limits left at zero are not set: the pair is judged by SBP's alone.
+        SetPanicLimits(35, 39, 60, 150, 0, 20, 95, 100, 90, 140, 0, 0)
+        site.Open()
+        Assert.Contains(pressure.Replace(" style='color:red'", ""), site.Element("divVtlslists"))
     End Sub
 
     <Fact>

@@ -110,10 +110,14 @@ Public Class PageMethodTests
 
         Const Row As String = " WHERE module = 'MSS' AND param_name = 'TELECONSULT INVITATION SMS'"
         Try
-            Site.Exec("UPDATE service_param SET smstemplate = '<PATIENT> (<PATIENTID>), <DOCTOR> <DATE> <TIME> <MEETINGID> <TELECONSULTLINK>'" & Row)
+            ' Without the service parameter the default message goes out all the same.
+            Site.Exec("DELETE FROM service_param" & Row)
+            Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "Y", ",""invType"":""S"",""invTo"":""3" & site.Key & """")).GetString)
+            Assert.StartsWith("Hi jane doe, Your tele-consultation", CStr(Site.Value("SELECT message FROM sms_outbox WHERE mobileno = @p0", "3" & site.Key)))
+            Site.Exec("INSERT INTO service_param VALUES ('MSS', 'TELECONSULT INVITATION SMS', '<PATIENT> (<PATIENTID>), <DOCTOR> <DATE> <TIME> <MEETINGID> <TELECONSULTLINK>', 'TELECONSULT')")
             Assert.Equal("True", site.CallMethod("SendInvitation", Params(site, "Y", ",""invType"":""S"",""invTo"":""2" & site.Key & """")).GetString)
         Finally
-            Site.Exec("UPDATE service_param SET smstemplate = NULL" & Row)
+            Site.Exec("INSERT INTO service_param VALUES ('MSS', 'TELECONSULT INVITATION SMS', NULL, 'TELECONSULT') ON CONFLICT DO NOTHING; UPDATE service_param SET smstemplate = NULL" & Row)
         End Try
         Dim sent As String = at.ToString("dd/MM/yyyy hh:mm tt", Globalization.CultureInfo.InvariantCulture)
         Assert.StartsWith("jane doe (" & site.PtNo & "), Dr. John Smith " & sent & " " & token & " " & MeetingUrl & "&id=" & B64(site.VisitNo) & "&jwt=",
