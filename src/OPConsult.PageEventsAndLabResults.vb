@@ -144,8 +144,8 @@ Partial Class EMR_OPConsult
             End If
 
             If patno.Length > 0 Then
-                If objPatientBLL.SavePatientRemarks(patno, txtRemarks.Value.Trim, doccode, deptcode, rdbremarks.SelectedValue.ToString.Trim, hdnDocwisePatRemarks.Value, _
-                                                  hdnRemarkStatus.Value.Trim.ToString) Then
+                If objPatientBLL.SavePatientRemarks(patno, txtRemarks.Value.Trim, doccode, deptcode, rdbremarks.SelectedValue.Trim, hdnDocwisePatRemarks.Value, _
+                                                  hdnRemarkStatus.Value.Trim) Then
                     RunScript("$('#btnSaveRemarks').hide();", True)
                     DivRemarks.Style("display") = "block"
                 Else
@@ -171,7 +171,7 @@ Partial Class EMR_OPConsult
                 divClinicalProblem.Visible = True
                 divCPhead.Visible = True
                 divClinicalProblem.InnerText = dt.Rows(0)("CPC_CLProblem")
-                divClinicalProblem.Attributes.Add("data-clinical", dt.Rows(0)("CPC_CLProblem").ToString.Replace(Chr(13) & Chr(10), "<br />").Replace(Chr(13), "<br />").Replace(Chr(10), "<br />"))
+                divClinicalProblem.Attributes.Add("data-clinical", dt.Rows(0)("CPC_CLProblem").ToString.Replace(vbCrLf, "<br />").Replace(vbCr, "<br />").Replace(vbLf, "<br />"))
             Else
                 divClinicalProblem.Visible = False
                 divCPhead.Visible = False
@@ -357,7 +357,7 @@ Partial Class EMR_OPConsult
                 If where = "S" Then
 
                     dtto = System.DateTime.Today
-                    loaddt = CDate(System.DateTime.Today).AddMonths(-6)
+                    loaddt = System.DateTime.Today.AddMonths(-6)
 
                     '' to bring the corrected rows with panic and abnormal greater than 0
                     FDate = "panic > 0 or abnormal > 0"

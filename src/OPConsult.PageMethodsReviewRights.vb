@@ -202,8 +202,7 @@ Partial Class EMR_OPConsult
             Dim visdate As Date
             objFunc.ConvertToDate(visitdate, visdate, "dd/MM/yyyy")
 
-            Dim result As Object = New Object
-            result = New OpConsultBLL().saveHiddenConsult(ptno, visitno, docode, hiddenconsult, visdate)
+            Dim result As Object = New OpConsultBLL().saveHiddenConsult(ptno, visitno, docode, hiddenconsult, visdate)
 
             If TypeOf result Is Boolean Then
                 If CType(result, Boolean) = True Then Return "Success" Else Return "Failure"
@@ -362,7 +361,7 @@ Partial Class EMR_OPConsult
             Dim dtDonormenu As DataTable = New MenuBLL().GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "WE", "S", "")
             If IsNothing(dtDonormenu) = False Then
                 If dtDonormenu.Rows.Count > 0 Then
-                    Dim rows() As DataRow = dtDonormenu.[Select]("[CMENU_UNIQUEID]='SHOW_DONORMARK'")
+                    Dim rows() As DataRow = dtDonormenu.Select("[CMENU_UNIQUEID]='SHOW_DONORMARK'")
                     If rows.Count > 0 Then
                         btnDonor.Visible = True
                     Else

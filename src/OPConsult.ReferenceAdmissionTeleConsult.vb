@@ -164,7 +164,7 @@ Partial Class EMR_OPConsult
                     dtTeleConsultInfo = objBllconsult.GetTeleConsultSettings(DoCode, Session("HoCode"))
                     If Not IsNothing(dtTeleConsultInfo) AndAlso dtTeleConsultInfo.Rows.Count > 0 Then
 
-                        If (dtTeleConsultInfo(0))("DOC_INTERNALTELECONSULT") = "Y" Then
+                        If dtTeleConsultInfo(0)("DOC_INTERNALTELECONSULT") = "Y" Then
 
                             btnTeleConsult.Visible = True
                             btnTeleConsult.Attributes.Add("data-internalteleconsult", "Y")

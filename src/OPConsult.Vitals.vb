@@ -120,7 +120,7 @@ Partial Class EMR_OPConsult
                     ' unit label.
                     objHospSett = objSettingsBLL.GetHospitalSettings()
                     Dim CustomDt As New DataTable()
-                    VitalDt = vitalBLL.RetrieveByVisitDateinRightPanel((Request.Item("pt_no")), 10, Nothing)
+                    VitalDt = vitalBLL.RetrieveByVisitDateinRightPanel(Request.Item("pt_no"), 10, Nothing)
 
                     If VitalDt.Rows.Count > 0 Then
                         ' Every column named in this filter must exist in VitalDt, or Select
