@@ -342,7 +342,7 @@ Partial Class EMR_OPConsult
         Dim opvisitdt As New System.Data.DataTable
         Dim where As String = "Y"
         Dim VisitDate As DateTime
-        Dim FDate As String = ""
+        Dim ResultFilter As String = ""
 
         Try
 
@@ -360,7 +360,7 @@ Partial Class EMR_OPConsult
                     loaddt = System.DateTime.Today.AddMonths(-6)
 
                     '' to bring the corrected rows with panic and abnormal greater than 0
-                    FDate = "panic > 0 or abnormal > 0"
+                    ResultFilter = "panic > 0 or abnormal > 0"
                 Else
                     '' Since the left panel date sorts in descending with todays date come on top. 
                     objdbfun.ConvertToDate(Request("VisitDate"), VisitDate, "dd/MM/yyyy")
@@ -398,7 +398,7 @@ Partial Class EMR_OPConsult
 
                         dt = LabResultBLL.GetLabResults(Request("pt_no"), loaddt, dtto, "", "", "", "", Request("DoCode"), where, 0, "", 0, "")
 
-                        If dt.Select(FDate, "bmd_date DESC").Length > 0 Then
+                        If dt.Select(ResultFilter, "bmd_date DESC").Length > 0 Then
 
 
                             SbLb.Append("<tr>")
@@ -407,7 +407,7 @@ Partial Class EMR_OPConsult
                             SbLb.Append("</tr>")
 
 
-                            For Each dr As DataRow In dt.Select(FDate, "bmd_date DESC")
+                            For Each dr As DataRow In dt.Select(ResultFilter, "bmd_date DESC")
 
                                 RowNo = RowNo + 1
 

@@ -265,7 +265,7 @@ Partial Class EMR_OPConsult
     Protected Sub generate_Click(sender As Object, e As EventArgs) Handles generate.Click
         Dim func As New GenFunction
         Dim OpConsultDto As New OpConsultDto
-        Dim OpConsultBLL As New PrescriptionBLL
+        Dim PrescriptionBLL As New PrescriptionBLL
         Dim ReturnFlag As Boolean = False
         Dim revdt As Date
         Dim OpVisitdt As Date
@@ -291,7 +291,7 @@ Partial Class EMR_OPConsult
             OpConsultDto.UserCode = Session("UserCode")
 
             OpConsultDto.ReviewDate = revdt
-            ReturnFlag = OpConsultBLL.SaveReviewdt(OpConsultDto)
+            ReturnFlag = PrescriptionBLL.SaveReviewdt(OpConsultDto)
 
             If ReturnFlag Then
                 RunScript("$('#btnappointment').show();", True)
